@@ -23,15 +23,13 @@ Module Module1
             agInfiniiumMeas = agInfiniium.Measurements.Item("Channel1")
 
             ' An example showing the a waveform that is setup as an extended type - variant or waveform type
-            Dim p As Integer
             Dim theWaveformArray() As Double
             Dim theXorigin As Double
             Dim theXIncrement As Double
 
             Console.WriteLine("Reading waveform...")
             agInfiniiumMeas.ReadWaveform(-1, theWaveformArray, theXorigin, theXIncrement)
-            p = theWaveformArray.Length
-            Console.WriteLine("Points: {0}", p)
+            Console.WriteLine("Points: {0}", theWaveformArray.Length)
             Console.WriteLine("First 3 points:")
             ' Indexes 0 to 2 without checking the length, so a waveform with fewer than three
             ' points raises an exception that the Catch reports.
